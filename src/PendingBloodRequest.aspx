@@ -1,5 +1,5 @@
 <%@ Page Language="vb" AutoEventWireup="false"
-    CodeFile="PendingBloodRequest.aspx.vb" Inherits="BloodBank_PendingBloodRequest" %>
+    CodeBehind="PendingBloodRequest.aspx.vb" Inherits="BloodBank_PendingBloodRequest" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml">
@@ -9,6 +9,38 @@
     <link href="../css/EMRStyle.css" rel="stylesheet" type="text/css" />
     <link href="../CSS/EMRPatientRecord.css" rel="stylesheet" type="text/css" />
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet" />
+    <script src="node_modules/jquery/dist/jquery.min.js" type="text/javascript"></script>
+    <script type="text/javascript">
+        function ChnageStatus(code, status) {
+            $.ajax({ type: "POST", url: "PendingBloodRequest.aspx/ChnageStatus", contentType: "application/json; charset=utf-8", dataType: "json",
+                data: JSON.stringify({ Subdt: { reqno: code, status: status} }),
+                success: function (r) { if (r.d == "Success") $('#btnRefresh').click(); else alert("Status of request " + code + " was not changed."); }
+            });
+        }
+        function processCrossMatch(code) { ChnageStatus(code, "Y"); }
+        function EditItem(img) {
+            var code = $(img).attr('data-reqno');
+            var status = $(img).closest('tr').find('input[id$=hidunderprocess]').val() == "Y" ? "N" : "Y";
+            if (confirm("Change the status of request " + code + " to " + (status == "Y" ? "Under Process" : "Pending") + "?")) ChnageStatus(code, status);
+        }
+        function DeleteItem(img) {
+            var code = $(img).attr('data-reqno');
+            if (!confirm("Delete request " + code + "?")) return;
+            $.ajax({ type: "POST", url: "PendingBloodRequest.aspx/DeleteItem", contentType: "application/json; charset=utf-8", dataType: "json",
+                data: JSON.stringify({ paramData: { reqno: code} }),
+                success: function (r) { if (r.d == 1) $('#btnRefresh').click(); else alert("Request " + code + " was not deleted."); }
+            });
+        }
+        function processPrinting(code) {
+            var row = $('input[id$=hidRequestCode][value="' + code + '"]').closest('tr');
+            var win = window.open('', '_blank');
+            win.document.write('<html><head><title>Request ' + code + '</title></head><body><table border="1" style="border-collapse: collapse;">'
+                + $('#tblBloodRequests tr:first').prop('outerHTML') + row.prop('outerHTML') + '</table></body></html>');
+            win.document.close();
+            win.print();
+        }
+        $(document).keydown(function (e) { if (e.altKey && e.which == 79) { $('#btnRegClose').click(); return false; } });
+    </script>
 </head>
 <body>
     <div class="TitleDisplay" id="divPatientTitle" runat="server">
@@ -22,6 +54,13 @@
             <div id="divlist" runat="server" style="width: 100%; height: 100%; box-sizing:border-box;overflow:auto;">
                                         <asp:Repeater ID="rptBloodBagStock" runat="server">
                                             <HeaderTemplate>
+                                                <table id="tblBloodRequests" class="TableData" style="width: 100%; border-collapse: collapse;">
+                                                <tr class="TableHeader">
+                                                    <th>SL No</th><th>Request Code</th><th>Patient ID</th><th>Patient Name</th><th>IP No</th>
+                                                    <th>Indication</th><th>Requested Components</th><th>Blood Group</th><th>Previous Transfusion</th>
+                                                    <th>Transfusion Reaction</th><th>H/O Pregnancy</th><th>Requested At</th><th>Required At</th>
+                                                    <th>Doctor, Department</th><th>Test Done</th><th>Status</th><th colspan="3"></th>
+                                                </tr>
                                             </HeaderTemplate>
                                             <ItemTemplate>
                                                 <tr class="TableData" id=' <%#"SelectedDonorRow" & Container.DataItem("RequestCode")%>'
@@ -122,7 +161,7 @@
                                             </FooterTemplate>
                                         </asp:Repeater>
                                             </div>
-                                        <table id="tblRequsestition" runat="server" style="width: 100%; margin-top: 10%;display:none;">
+                                        <table id="tblRequsestition" runat="server" style="width: 100%; margin-top: 10%;">
                                             <tr runat="server">
                                                 <td runat="server" style="width: 100%; text-align: center;">
                                                     <asp:Label runat="server" ID="LBLnodataApproved" Text="No Blood Requisition Found to Cross Match"
@@ -133,7 +172,7 @@
                                     </div>
                                     <div class="row" style="width: 100%; height: 10%; margin-top: 10px;">
                     <input type="button" class="NewButton" value="Save" id="btnRegistration" runat="server" visible="false" style="height: 35px; width: 50px;" />
-                    <input type="button" class="NewButton" title="Click to close" id="btnRegClose" runat="server" value="Close [Alt+O]" style="height: 35px; width: 90px;" />
+                    <input type="button" class="NewButton" title="Click to close" id="btnRegClose" runat="server" onclick="window.close();" value="Close [Alt+O]" style="height: 35px; width: 90px;" />
                      <input type="button" class="NewButton" id="btnRefresh" runat="server" value="" style="height: 35px; display:none; width: 50px;" />
                 </div>
             </ContentTemplate>
