@@ -49,7 +49,7 @@
     <form id="form1" runat="server">
     <asp:ScriptManager ID="ScriptManager1" runat="server">
     </asp:ScriptManager>
-    <asp:UpdatePanel ID="UPDpanel" runat="server" style="width: 100%; height: 100%; box-sizing: border-box">
+    <asp:UpdatePanel ID="UPDpanel" runat="server">
         <ContentTemplate>
             <div id="divlist" runat="server" style="width: 100%; height: 100%; box-sizing:border-box;overflow:auto;">
                                         <asp:Repeater ID="rptBloodBagStock" runat="server">
