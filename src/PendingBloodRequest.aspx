@@ -20,7 +20,7 @@
         function processCrossMatch(code) { ChnageStatus(code, "Y"); }
         function EditItem(img) {
             var code = $(img).attr('data-reqno');
-            var status = $(img).closest('tr').find('input[id$=hidunderprocess]').val() == "Y" ? "N" : "Y";
+            var status = $(img).closest('tr').find('input[name$=hidunderprocess]').val() == "Y" ? "N" : "Y";
             if (confirm("Change the status of request " + code + " to " + (status == "Y" ? "Under Process" : "Pending") + "?")) ChnageStatus(code, status);
         }
         function DeleteItem(img) {
@@ -32,7 +32,7 @@
             });
         }
         function processPrinting(code) {
-            var row = $('input[id$=hidRequestCode][value="' + code + '"]').closest('tr');
+            var row = $('input[name$=hidRequestCode][value="' + code + '"]').closest('tr');
             var win = window.open('', '_blank');
             win.document.write('<html><head><title>Request ' + code + '</title></head><body><table border="1" style="border-collapse: collapse;">'
                 + $('#tblBloodRequests tr:first').prop('outerHTML') + row.prop('outerHTML') + '</table></body></html>');
