@@ -24,7 +24,9 @@ Public Class PendingBloodRequestTests
 
     <Fact>
     Public Sub HospitalWithoutRequestsSeesTheMessage()
-        Assert.Contains("No Blood Requisition Found to Cross Match", New Site("HE").Open())
+        Dim page As String = New Site("HE").Open()
+        Assert.Contains("No Blood Requisition Found to Cross Match", page)
+        Assert.DoesNotMatch("tblRequsestition""[^>]*display:none", page)
     End Sub
 
     <Fact>
