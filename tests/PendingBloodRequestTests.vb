@@ -48,17 +48,17 @@ Public Class PendingBloodRequestTests
     End Sub
 
     <Fact>
-    Public Sub PrintButtonRunsProcessPrintingForItsRequest()
+    Public Sub PrintAndCrossMatchButtonsRunTheirScriptForTheRowsRequest()
         Site.AddRequest("P1", "HP")
         Dim user As New Site("HP")
         Assert.Contains("processPrinting('P1');", user.Click(user.Open(), "imgHistory"))
+        Assert.Contains("processCrossMatch('P1');", user.Click(user.Open(), "IMGCrossMatch"))
     End Sub
 
     <Fact>
     Public Sub CrossMatchTakesTheRequestUnderProcess()
         Site.AddRequest("C1", "HC")
         Dim user As New Site("HC")
-        Assert.Contains("processCrossMatch('C1');", user.Click(user.Open(), "IMGCrossMatch"))
         Assert.Equal("{""d"":""Success""}", user.CallMethod("ChnageStatus", "{""Subdt"":{""reqno"":""C1"",""status"":""Y""}}"))
         Dim page As String = user.Open()
         Assert.Contains("Under Process", page)

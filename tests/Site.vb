@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Net
-Imports System.Xml.Linq
 Imports Npgsql
 
 ''' <summary>The running site (started by ./run test) as one visitor sees it, and its database.</summary>
