@@ -22,7 +22,7 @@ Public Class BloodBank_PendingBloodRequest : Inherits System.Web.UI.Page : Imple
         Try
 
             Dim bloodbankBAL As New BloodBankBLL
-            Dim dtb As DataTable = New DataTable
+            Dim dtb As DataTable
             Dim i As Integer
 
             dtb = bloodbankBAL.GetBloodRequests("", Trim(CType(Session("HoCode"), String)))
@@ -66,10 +66,10 @@ Public Class BloodBank_PendingBloodRequest : Inherits System.Web.UI.Page : Imple
     Protected Sub rptBloodBagStock_ItemCommand(source As Object, e As RepeaterCommandEventArgs) Handles rptBloodBagStock.ItemCommand
         If e.CommandName = "Print" Then
 
-            Dim requsetnumber As String = CType(e.CommandArgument.ToString().Trim(), String)
+            Dim requsetnumber As String = e.CommandArgument.ToString().Trim()
             Call RunScript("processPrinting('" & requsetnumber & "');", True)
         ElseIf e.CommandName = "CrossMatch" Then
-            Dim requsetnumber As String = CType(e.CommandArgument.ToString().Trim(), String)
+            Dim requsetnumber As String = e.CommandArgument.ToString().Trim()
             Call RunScript("processCrossMatch('" & requsetnumber & "');", True)
         End If
 
@@ -112,7 +112,6 @@ Public Class BloodBank_PendingBloodRequest : Inherits System.Web.UI.Page : Imple
                 End If
             End If
         Catch ex As Exception
-            Dim Err As Exception = ex
         End Try
     End Sub
 
